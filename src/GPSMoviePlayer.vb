@@ -920,9 +920,9 @@ Public Class GPSMoviePlayer
                 'CreationTime
                 CreationTime = CLng(Val("&H " & Hex(buff(mvhdatombegin + 12 + 0)).PadLeft(2, "0"c) & Hex(buff(mvhdatombegin + 12 + 1)).PadLeft(2, "0"c) & Hex(buff(mvhdatombegin + 12 + 2)).PadLeft(2, "0"c) & Hex(buff(mvhdatombegin + 12 + 3)).PadLeft(2, "0"c)))
                 'TimeScale
-                Timescale = CLng(Val("&H " & Hex(buff(mvhdatombegin + 16 + 0)).PadLeft(2, "0"c) & Hex(buff(mvhdatombegin + 16 + 1)).PadLeft(2, "0"c) & Hex(buff(mvhdatombegin + 16 + 2)).PadLeft(2, "0"c) & Hex(buff(mvhdatombegin + 16 + 3)).PadLeft(2, "0"c)))
+                Timescale = CLng("&H" & Hex(buff(mvhdatombegin + 16 + 0)).PadLeft(2, "0"c) & Hex(buff(mvhdatombegin + 16 + 1)).PadLeft(2, "0"c) & Hex(buff(mvhdatombegin + 16 + 2)).PadLeft(2, "0"c) & Hex(buff(mvhdatombegin + 16 + 3)).PadLeft(2, "0"c))
                 'Duration
-                Duration = CLng(Val("&H " & Hex(buff(mvhdatombegin + 20 + 0)).PadLeft(2, "0"c) & Hex(buff(mvhdatombegin + 20 + 1)).PadLeft(2, "0"c) & Hex(buff(mvhdatombegin + 20 + 2)).PadLeft(2, "0"c) & Hex(buff(mvhdatombegin + 20 + 3)).PadLeft(2, "0"c)))
+                Duration = CLng("&H" & Hex(buff(mvhdatombegin + 20 + 0)).PadLeft(2, "0"c) & Hex(buff(mvhdatombegin + 20 + 1)).PadLeft(2, "0"c) & Hex(buff(mvhdatombegin + 20 + 2)).PadLeft(2, "0"c) & Hex(buff(mvhdatombegin + 20 + 3)).PadLeft(2, "0"c))
 
                 ' The duration and timescale are 32-bit big-endian values at 20 and 16 bytes after
                 ' the start of the "mvhd" type tag. The result is in seconds: 90000 ticks at a
