@@ -589,7 +589,8 @@ Public Class GPSMoviePlayer
         Dim rect As New Rectangle(0, 0, 0, 0)
         Dim unCag As New Rectangle(0, 0, 0, 0)
 
-        pickedPrintImage = New Bitmap(PlayerControl.Width, PlayerControl.Height)
+        ' The frame carries the screen's resolution, which pDocument_PrintPage divides by.
+        pickedPrintImage = New Bitmap(PlayerControl.Width, PlayerControl.Height, CreateGraphics())
         dstGraphic = Graphics.FromImage(pickedPrintImage)
 
         rect.X = lp.X

@@ -13,36 +13,27 @@ Public Class OlderPlayerTests
     <Fact>
     Public Sub BelowNineTheDialogOpensItsLinkRunsExplorerAndOkClosesIt()
         ' An explorer.exe of the test's own records the address it is given.
-        Dim folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "miverix-explorer-" & Guid.NewGuid().ToString("N"))).FullName
+        Dim folder As String = SampleMovie.WorkingFolder()
         Dim opened As String = Path.Combine(folder, "opened.txt")
         File.WriteAllText(Path.Combine(folder, "explorer.exe"), "#!/bin/sh" & vbLf & "echo ""$1"" > '" & opened & "'" & vbLf)
         Process.Start("chmod", "+x " & Path.Combine(folder, "explorer.exe")).WaitForExit()
         Environment.SetEnvironmentVariable("PATH", folder & ":" & savedPath)
         Environment.SetEnvironmentVariable("WMP_VERSION", "8.0.0.0")
-        Environment.CurrentDirectory = folder
 
         Dim dialogSeen As Boolean = False
-        Using answer As New Timer With {.Interval = 200}
-            AddHandler answer.Tick,
-                Sub()
-                    For Each open As Form In Application.OpenForms
-                        Dim dialog As MediaPlayerOutDatedlg = TryCast(open, MediaPlayerOutDatedlg)
-                        If dialog IsNot Nothing AndAlso dialog.Visible Then
-                            answer.Stop()
-                            dialogSeen = True
-                            GetType(LinkLabel).GetMethod("OnLinkClicked", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(dialog.LinkLabel1, {New LinkLabelLinkClickedEventArgs(dialog.LinkLabel1.Links(0))})
-                            dialog.OK_Button.PerformClick()
-                            Exit For
-                        End If
-                    Next
-                End Sub
-            answer.Start()
-            Using player As New GPSMoviePlayer()
-                player.Show()
-                SampleMovie.Pump(500)
-                Assert.True(dialogSeen)
-                Assert.False(player.IsSupportRate())
-            End Using
+        Using answer As Timer = SampleMovie.WhenDialogOpens(
+                Function(f) TypeOf f Is MediaPlayerOutDatedlg,
+                Sub(f)
+                    Dim dialog As MediaPlayerOutDatedlg = DirectCast(f, MediaPlayerOutDatedlg)
+                    dialogSeen = True
+                    GetType(LinkLabel).GetMethod("OnLinkClicked", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(dialog.LinkLabel1, {New LinkLabelLinkClickedEventArgs(dialog.LinkLabel1.Links(0))})
+                    dialog.OK_Button.PerformClick()
+                End Sub),
+            player As New GPSMoviePlayer()
+            player.Show()
+            SampleMovie.Pump(500)
+            Assert.True(dialogSeen)
+            Assert.False(player.IsSupportRate())
         End Using
         Assert.Equal("http://windows.microsoft.com/en-US/windows/downloads/windows-media-player", File.ReadAllText(opened).Trim())
     End Sub

@@ -52,4 +52,33 @@ Public Module SampleMovie
         Loop
     End Sub
 
+    ''' <summary>
+    ''' Answers a modal dialog from the test: once an open form passes the check, the timer stops
+    ''' and hands it to answer.
+    ''' </summary>
+    Public Function WhenDialogOpens(check As Func(Of Form, Boolean), answer As Action(Of Form)) As Timer
+        Dim poll As New Timer With {.Interval = 200}
+        AddHandler poll.Tick,
+            Sub()
+                For Each open As Form In Application.OpenForms
+                    If open.Visible AndAlso check(open) Then
+                        poll.Stop()
+                        answer(open)
+                        Exit For
+                    End If
+                Next
+            End Sub
+        poll.Start()
+        Return poll
+    End Function
+
+    ''' <summary>
+    ''' Makes a fresh folder the working folder.
+    ''' </summary>
+    Public Function WorkingFolder() As String
+        Dim folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "miverix-" & Guid.NewGuid().ToString("N"))).FullName
+        Environment.CurrentDirectory = folder
+        Return folder
+    End Function
+
 End Module

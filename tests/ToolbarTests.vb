@@ -1,0 +1,103 @@
+Imports System.Drawing.Printing
+Imports System.Reflection
+
+Public Class ToolbarTests
+
+    Private Shared Sub Click(button As PicButton)
+        GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(button.MyPic, {EventArgs.Empty})
+    End Sub
+
+    Private Shared Function FindButton(parent As Control, text As String) As Button
+        For Each child As Control In parent.Controls
+            If TypeOf child Is Button AndAlso child.Text.Replace("&", "") = text Then Return DirectCast(child, Button)
+            Dim found As Button = FindButton(child, text)
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
+    End Function
+
+    Private Shared Function PlayingSample() As GPSMoviePlayer
+        Dim folder As String = SampleMovie.WorkingFolder()
+        Dim movie As String = SampleMovie.Write(Path.Combine(folder, "20240105123000.mp4"), 40, SampleMovie.Fix(900000, "2232.1234", "N", "11400.5000", "E"))
+        File.WriteAllLines("lastConfig.dat", {movie})
+        Dim player As New GPSMoviePlayer()
+        player.Show()
+        SampleMovie.Pump(300)
+        player.PlayerControl.Ctlcontrols.pause()
+        player.PlayerControl.Ctlcontrols.currentPosition = 8
+        Return player
+    End Function
+
+    <Fact>
+    Public Sub SnapshotSavesTheVideoAreaUnderTheRecordedTime()
+        Using player As GPSMoviePlayer = PlayingSample(), answer As Timer = SampleMovie.WhenDialogOpens(
+                Function(f) FindButton(f, "Save") IsNot Nothing, Sub(f) FindButton(f, "Save").PerformClick())
+            player.SaveSnapDialog.InitialDirectory = Environment.CurrentDirectory
+            Click(player.PicBtnSnap)
+            Dim saved As String = Path.Combine(Environment.CurrentDirectory, "20240105123008.jpg")
+            Assert.True(File.Exists(saved))
+            Using jpeg As Image = Image.FromFile(saved)
+                Assert.Equal(player.PlayerControl.Size, jpeg.Size)
+            End Using
+            Assert.True(player.PlayScrollBar.Visible)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SnapshotWithNothingLoadedSaysSo()
+        SampleMovie.WorkingFolder()
+        Dim message As String = Nothing
+        Using player As New GPSMoviePlayer(), answer As Timer = SampleMovie.WhenDialogOpens(
+                Function(f) f.GetType().Name = "MessageBoxForm",
+                Sub(f)
+                    message = CStr(f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f))
+                    f.Close()
+                End Sub)
+            player.Show()
+            Click(player.PicBtnSnap)
+            Assert.Equal("No Movie Playing.", message)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PrintPreviewsTheFrameOnALandscapePage()
+        Using player As GPSMoviePlayer = PlayingSample(), answer As Timer = SampleMovie.WhenDialogOpens(
+                Function(f) TypeOf f Is PrintPreviewDialog, Sub(f) f.Close())
+            Click(player.PicBtnPrint)
+            Assert.Equal(WMPLib.WMPPlayState.wmppsPaused, player.PlayerControl.playState)
+            Dim document As PrintDocument = CType(GetType(GPSMoviePlayer).GetField("pDocument", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(player), PrintDocument)
+            Assert.True(document.DefaultPageSettings.Landscape)
+            Dim preview As New PreviewPrintController()
+            document.PrintController = preview
+            document.Print()
+            Dim page As Bitmap = DirectCast(preview.GetPreviewPageInfo()(0).Image, Bitmap)
+            ' The black frame stands in the middle of the white page.
+            Assert.Equal(Color.Black.ToArgb(), page.GetPixel(page.Width \ 2, page.Height \ 2).ToArgb())
+            Assert.Equal(Color.White.ToArgb(), page.GetPixel(page.Width \ 2, 1).ToArgb())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub APrintedFrameIsScaledUntilItFitsThePage()
+        ' The rule's own example: a 643 x 385 frame at 96 dpi on a page 1100 wide stops at s1 = 164,
+        ' drawn 643 * 164 / 100 = 1055 wide.
+        Dim frame As New Bitmap(643, 385)
+        frame.SetResolution(96, 96)
+        Using g As Graphics = Graphics.FromImage(frame)
+            g.Clear(Color.Red)
+        End Using
+        Dim page As New Bitmap(1100, 850)
+        Using player As New GPSMoviePlayer(), g As Graphics = Graphics.FromImage(page)
+            g.Clear(Color.White)
+            GetType(GPSMoviePlayer).GetField("pickedPrintImage", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(player, frame)
+            Dim args As New PrintPageEventArgs(g, New Rectangle(0, 0, 1100, 850), New Rectangle(0, 0, 1100, 850), New PageSettings())
+            GetType(GPSMoviePlayer).GetMethod("pDocument_PrintPage", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(player, {Nothing, args})
+        End Using
+        Dim middle As Integer = 96 + 631 \ 2
+        Assert.Equal(Color.Red.ToArgb(), page.GetPixel(1050, middle).ToArgb())
+        Assert.Equal(Color.White.ToArgb(), page.GetPixel(1062, middle).ToArgb())
+        Assert.Equal(Color.White.ToArgb(), page.GetPixel(500, 90).ToArgb())
+        Assert.Equal(Color.Red.ToArgb(), page.GetPixel(500, 100).ToArgb())
+    End Sub
+
+End Class
