@@ -1502,14 +1502,17 @@ Public Class GPSMoviePlayer
                             valus = pos1
                         Else
                             ' A $BEGIN without a $END in this chunk moves the next chunk's start
-                            ' to that $BEGIN's file offset.
-                            readEndPosition = gCount
+                            ' to one byte before that $BEGIN, since FindText finds no match at
+                            ' index 0. A $BEGIN already at index 1 is passed over, so the scan
+                            ' still moves on.
+                            readEndPosition = Math.Max(gCount - 1, readEndPosition + 1)
                             Exit Do
                         End If
                     Else
-                        ' No more $BEGIN in this chunk, so the whole chunk is done and the next
-                        ' read starts 100,000 bytes further on.
-                        readEndPosition = readEndPosition + FileReadBufferSize
+                        ' No more $BEGIN in this chunk, so the whole chunk is done. The next read
+                        ' starts 6 bytes before its end, so that a "$BEGIN" cut by the chunk's
+                        ' end is found whole.
+                        readEndPosition = readEndPosition + FileReadBufferSize - Len("$BEGIN")
                     End If
                 Loop
                 FileGPSTagTable.Item(filePath).FileTagScanToLength = readEndPosition

@@ -13,7 +13,7 @@ Public Class OlderPlayerTests
     <Fact>
     Public Sub BelowNineTheDialogOpensItsLinkRunsExplorerAndOkClosesIt()
         ' An explorer.exe of the test's own records the address it is given.
-        Dim folder As String = SampleMovie.WorkingFolder()
+        Dim folder As String = FormDriver.WorkingFolder()
         Dim opened As String = Path.Combine(folder, "opened.txt")
         File.WriteAllText(Path.Combine(folder, "explorer.exe"), "#!/bin/sh" & vbLf & "echo ""$1"" > '" & opened & "'" & vbLf)
         Process.Start("chmod", "+x " & Path.Combine(folder, "explorer.exe")).WaitForExit()
@@ -21,7 +21,7 @@ Public Class OlderPlayerTests
         Environment.SetEnvironmentVariable("WMP_VERSION", "8.0.0.0")
 
         Dim dialogSeen As Boolean = False
-        Using answer As Timer = SampleMovie.WhenDialogOpens(
+        Using answer As Timer = FormDriver.WhenDialogOpens(
                 Function(f) TypeOf f Is MediaPlayerOutDatedlg,
                 Sub(f)
                     Dim dialog As MediaPlayerOutDatedlg = DirectCast(f, MediaPlayerOutDatedlg)
@@ -31,7 +31,7 @@ Public Class OlderPlayerTests
                 End Sub),
             player As New GPSMoviePlayer()
             player.Show()
-            SampleMovie.Pump(500)
+            FormDriver.Pump(500)
             Assert.True(dialogSeen)
             Assert.False(player.IsSupportRate())
         End Using
@@ -43,7 +43,7 @@ Public Class OlderPlayerTests
         Environment.SetEnvironmentVariable("WMP_VERSION", "11.0.0.0")
         Using player As New GPSMoviePlayer()
             player.Show()
-            SampleMovie.Pump(100)
+            FormDriver.Pump(100)
             Assert.False(player.PicBtnForward.Visible)
             Assert.False(player.PicBtnBackward.Visible)
             Assert.False(player.TrackBar_SpeedRate.Visible)

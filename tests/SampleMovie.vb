@@ -41,44 +41,4 @@ Public Module SampleMovie
         buff(at + 3) = CByte(value And 255)
     End Sub
 
-    ''' <summary>
-    ''' Lets the form's timers, workers and paint run for a while.
-    ''' </summary>
-    Public Sub Pump(milliseconds As Integer)
-        Dim until As Date = Date.Now.AddMilliseconds(milliseconds)
-        Do While Date.Now < until
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        Loop
-    End Sub
-
-    ''' <summary>
-    ''' Answers a modal dialog from the test: once an open form passes the check, the timer stops
-    ''' and hands it to answer.
-    ''' </summary>
-    Public Function WhenDialogOpens(check As Func(Of Form, Boolean), answer As Action(Of Form)) As Timer
-        Dim poll As New Timer With {.Interval = 200}
-        AddHandler poll.Tick,
-            Sub()
-                For Each open As Form In Application.OpenForms
-                    If open.Visible AndAlso check(open) Then
-                        poll.Stop()
-                        answer(open)
-                        Exit For
-                    End If
-                Next
-            End Sub
-        poll.Start()
-        Return poll
-    End Function
-
-    ''' <summary>
-    ''' Makes a fresh folder the working folder.
-    ''' </summary>
-    Public Function WorkingFolder() As String
-        Dim folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "miverix-" & Guid.NewGuid().ToString("N"))).FullName
-        Environment.CurrentDirectory = folder
-        Return folder
-    End Function
-
 End Module

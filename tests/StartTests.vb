@@ -8,7 +8,7 @@ Public Class StartTests
         Environment.CurrentDirectory = folder
         Using player As New GPSMoviePlayer()
             player.Show()
-            SampleMovie.Pump(300)
+            FormDriver.Pump(300)
             Assert.Equal(1, player.fileListLV.Items.Count)
             Assert.Equal(movie, player.fileListLV.Items(0).SubItems(1).Text)
             Assert.Equal("20240105123000.mp4", player.fileListLV.Items(0).SubItems(2).Text)

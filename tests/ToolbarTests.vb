@@ -3,26 +3,13 @@ Imports System.Reflection
 
 Public Class ToolbarTests
 
-    Private Shared Sub Click(button As PicButton)
-        GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(button.MyPic, {EventArgs.Empty})
-    End Sub
-
-    Private Shared Function FindButton(parent As Control, text As String) As Button
-        For Each child As Control In parent.Controls
-            If TypeOf child Is Button AndAlso child.Text.Replace("&", "") = text Then Return DirectCast(child, Button)
-            Dim found As Button = FindButton(child, text)
-            If found IsNot Nothing Then Return found
-        Next
-        Return Nothing
-    End Function
-
     Private Shared Function PlayingSample() As GPSMoviePlayer
-        Dim folder As String = SampleMovie.WorkingFolder()
+        Dim folder As String = FormDriver.WorkingFolder()
         Dim movie As String = SampleMovie.Write(Path.Combine(folder, "20240105123000.mp4"), 40, SampleMovie.Fix(900000, "2232.1234", "N", "11400.5000", "E"))
         File.WriteAllLines("lastConfig.dat", {movie})
         Dim player As New GPSMoviePlayer()
         player.Show()
-        SampleMovie.Pump(300)
+        FormDriver.Pump(300)
         player.PlayerControl.Ctlcontrols.pause()
         player.PlayerControl.Ctlcontrols.currentPosition = 8
         Return player
@@ -30,7 +17,7 @@ Public Class ToolbarTests
 
     <Fact>
     Public Sub SnapshotSavesTheVideoAreaUnderTheRecordedTime()
-        Using player As GPSMoviePlayer = PlayingSample(), answer As Timer = SampleMovie.WhenDialogOpens(
+        Using player As GPSMoviePlayer = PlayingSample(), answer As Timer = FormDriver.WhenDialogOpens(
                 Function(f) FindButton(f, "Save") IsNot Nothing, Sub(f) FindButton(f, "Save").PerformClick())
             player.SaveSnapDialog.InitialDirectory = Environment.CurrentDirectory
             Click(player.PicBtnSnap)
@@ -45,9 +32,9 @@ Public Class ToolbarTests
 
     <Fact>
     Public Sub SnapshotWithNothingLoadedSaysSo()
-        SampleMovie.WorkingFolder()
+        FormDriver.WorkingFolder()
         Dim message As String = Nothing
-        Using player As New GPSMoviePlayer(), answer As Timer = SampleMovie.WhenDialogOpens(
+        Using player As New GPSMoviePlayer(), answer As Timer = FormDriver.WhenDialogOpens(
                 Function(f) f.GetType().Name = "MessageBoxForm",
                 Sub(f)
                     message = CStr(f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f))
@@ -61,7 +48,7 @@ Public Class ToolbarTests
 
     <Fact>
     Public Sub PrintPreviewsTheFrameOnALandscapePage()
-        Using player As GPSMoviePlayer = PlayingSample(), answer As Timer = SampleMovie.WhenDialogOpens(
+        Using player As GPSMoviePlayer = PlayingSample(), answer As Timer = FormDriver.WhenDialogOpens(
                 Function(f) TypeOf f Is PrintPreviewDialog, Sub(f) f.Close())
             Click(player.PicBtnPrint)
             Assert.Equal(WMPLib.WMPPlayState.wmppsPaused, player.PlayerControl.playState)
