@@ -75,4 +75,11 @@ Public Module FormDriver
         Process.Start("xdotool", "mousemove " & x & " " & y).WaitForExit()
     End Sub
 
+    ''' <summary>
+    ''' Calls a private method of the main form.
+    ''' </summary>
+    Public Function Invoke(player As GPSMoviePlayer, method As String, ParamArray args() As Object) As Object
+        Return GetType(GPSMoviePlayer).GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(player, args)
+    End Function
+
 End Module
