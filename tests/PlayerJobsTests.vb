@@ -294,8 +294,12 @@ Public Class PlayerJobsTests
             ' The close button stands at the top right, 1135 and 18 pixels into the window as Mono
             ' lays it out here.
             FormDriver.MovePointer(CInt(at(0)) + 1135, CInt(at(1)) + 18)
-            Run("xdotool", "click 1").WaitForExit()
-            Assert.True(program.WaitForExit(10000))
+            ' A click that comes before the window is ready is lost, so it is given again.
+            For attempt As Integer = 1 To 5
+                Run("xdotool", "click 1").WaitForExit()
+                If program.WaitForExit(2000) Then Exit For
+            Next
+            Assert.True(program.HasExited)
             Assert.Equal({listed}, File.ReadAllLines(Path.Combine(folder, "lastConfig.dat")))
         Finally
             If Not program.HasExited Then program.Kill()

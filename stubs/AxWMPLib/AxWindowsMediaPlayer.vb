@@ -74,12 +74,17 @@ Namespace WMPLib
             player = owner
         End Sub
 
+        ' With media loaded, the clock goes on from where it stands in the new state.
+        Private Sub MoveTo(state As WMPPlayState)
+            If player.currentMedia IsNot Nothing Then player.SetClock(player.ClockPosition, state, player.ClockRate)
+        End Sub
+
         Public Sub play()
-            If player.currentMedia IsNot Nothing Then player.SetClock(player.ClockPosition, WMPPlayState.wmppsPlaying, player.ClockRate)
+            MoveTo(WMPPlayState.wmppsPlaying)
         End Sub
 
         Public Sub pause()
-            If player.currentMedia IsNot Nothing Then player.SetClock(player.ClockPosition, WMPPlayState.wmppsPaused, player.ClockRate)
+            MoveTo(WMPPlayState.wmppsPaused)
         End Sub
 
         Public Sub [stop]()
@@ -87,11 +92,11 @@ Namespace WMPLib
         End Sub
 
         Public Sub fastForward()
-            If player.currentMedia IsNot Nothing Then player.SetClock(player.ClockPosition, WMPPlayState.wmppsScanForward, player.ClockRate)
+            MoveTo(WMPPlayState.wmppsScanForward)
         End Sub
 
         Public Sub fastReverse()
-            If player.currentMedia IsNot Nothing Then player.SetClock(player.ClockPosition, WMPPlayState.wmppsScanReverse, player.ClockRate)
+            MoveTo(WMPPlayState.wmppsScanReverse)
         End Sub
 
         ' In seconds.
