@@ -12,7 +12,9 @@ Public Class ICapture
         If frm Is Nothing AndAlso Application.OpenForms.Count > 0 Then frm = Application.OpenForms(0)
         Dim img As New Bitmap(frm.Width, frm.Height)
         Using g As Graphics = Graphics.FromImage(img)
-            g.CopyFromScreen(frm.Location, Point.Empty, frm.Size)
+            ' Only the part on the screen is copied, to its place in the window; the rest stays empty.
+            Dim shown As Rectangle = Rectangle.Intersect(frm.Bounds, SystemInformation.VirtualScreen)
+            g.CopyFromScreen(shown.Location, New Point(shown.X - frm.Left, shown.Y - frm.Top), shown.Size)
         End Using
         Return img
     End Function

@@ -31,6 +31,21 @@ Public Class ToolbarTests
     End Sub
 
     <Fact>
+    Public Sub SnapshotOfAWindowReachingPastTheScreenEdge()
+        Using player As GPSMoviePlayer = PlayingSample(), answer As Timer = FormDriver.WhenDialogOpens(
+                Function(f) FindButton(f, "Save") IsNot Nothing, Sub(f) FindButton(f, "Save").PerformClick())
+            player.Location = New Point(Screen.PrimaryScreen.Bounds.Width - player.Width \ 2, 0)
+            FormDriver.Pump(200)
+            player.SaveSnapDialog.InitialDirectory = Environment.CurrentDirectory
+            Click(player.PicBtnSnap)
+            Using jpeg As Image = Image.FromFile(Path.Combine(Environment.CurrentDirectory, "20240105123008.jpg"))
+                Assert.Equal(player.PlayerControl.Size, jpeg.Size)
+            End Using
+            Assert.True(player.Visible)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SnapshotWithNothingLoadedSaysSo()
         FormDriver.WorkingFolder()
         Dim message As String = Nothing
