@@ -15,32 +15,36 @@ Public Class ToolbarTests
         Return player
     End Function
 
-    <Fact>
-    Public Sub SnapshotSavesTheVideoAreaUnderTheRecordedTime()
-        Using player As GPSMoviePlayer = PlayingSample(), answer As Timer = FormDriver.WhenDialogOpens(
+    ''' <summary>
+    ''' Clicks Snapshot, saves under the offered name and returns the saved JPEG's size.
+    ''' </summary>
+    Private Shared Function SavedSnapshotSize(player As GPSMoviePlayer) As Size
+        Using answer As Timer = FormDriver.WhenDialogOpens(
                 Function(f) FindButton(f, "Save") IsNot Nothing, Sub(f) FindButton(f, "Save").PerformClick())
             player.SaveSnapDialog.InitialDirectory = Environment.CurrentDirectory
             Click(player.PicBtnSnap)
-            Dim saved As String = Path.Combine(Environment.CurrentDirectory, "20240105123008.jpg")
-            Assert.True(File.Exists(saved))
-            Using jpeg As Image = Image.FromFile(saved)
-                Assert.Equal(player.PlayerControl.Size, jpeg.Size)
-            End Using
+        End Using
+        Dim saved As String = Path.Combine(Environment.CurrentDirectory, "20240105123008.jpg")
+        Assert.True(File.Exists(saved))
+        Using jpeg As Image = Image.FromFile(saved)
+            Return jpeg.Size
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub SnapshotSavesTheVideoAreaUnderTheRecordedTime()
+        Using player As GPSMoviePlayer = PlayingSample()
+            Assert.Equal(player.PlayerControl.Size, SavedSnapshotSize(player))
             Assert.True(player.PlayScrollBar.Visible)
         End Using
     End Sub
 
     <Fact>
     Public Sub SnapshotOfAWindowReachingPastTheScreenEdge()
-        Using player As GPSMoviePlayer = PlayingSample(), answer As Timer = FormDriver.WhenDialogOpens(
-                Function(f) FindButton(f, "Save") IsNot Nothing, Sub(f) FindButton(f, "Save").PerformClick())
+        Using player As GPSMoviePlayer = PlayingSample()
             player.Location = New Point(Screen.PrimaryScreen.Bounds.Width - player.Width \ 2, 0)
             FormDriver.Pump(200)
-            player.SaveSnapDialog.InitialDirectory = Environment.CurrentDirectory
-            Click(player.PicBtnSnap)
-            Using jpeg As Image = Image.FromFile(Path.Combine(Environment.CurrentDirectory, "20240105123008.jpg"))
-                Assert.Equal(player.PlayerControl.Size, jpeg.Size)
-            End Using
+            Assert.Equal(player.PlayerControl.Size, SavedSnapshotSize(player))
             Assert.True(player.Visible)
         End Using
     End Sub
