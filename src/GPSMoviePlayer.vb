@@ -79,7 +79,7 @@ Public Class GPSMoviePlayer
 
 
     Private Const VK_SNAPSHOT As Int32 = 44
-    Private Declare Sub Sleep Lib "kernel32" Alias "Sleep" (ByVal dwMilliseconds As Long)
+    Private Declare Sub Sleep Lib "kernel32" Alias "Sleep" (ByVal dwMilliseconds As Integer)
     Private Declare Sub keybd_event Lib "user32" (ByVal bVk As Byte, ByVal bScan As Byte, ByVal dwFlags As Long, ByVal dwExtraInfo As Long)
     Dim style As NumberStyles = NumberStyles.Any
     ''' <summary>
@@ -216,7 +216,7 @@ Public Class GPSMoviePlayer
         If drResult = DialogResult.No Then
             e.Cancel = True
         End If
-        UnregisterHotKey(Me.Handle, 100)
+        If Not e.Cancel Then UnregisterHotKey(Me.Handle, 100)
     End Sub
     Public Function IsSupportRate() As Boolean
         Dim verstring As String = PlayerControl.versionInfo
@@ -505,8 +505,10 @@ Public Class GPSMoviePlayer
             MsgBox("In older versions of Windows Media Player, you will need to turn off video overlays. Click ""Tools,"" then ""Options."" In the Options window, click the ""Performance"" tab, then click the ""Advanced"" button. Under ""Video Acceleration,"" click in the checkbox to remove the check from the ""Use Overlays"" option.")
         End If
         ' PlayScrollBar overlaps the bottom of the video area, so it is hidden to keep it out of
-        ' the crop. The UI thread is then blocked for one second before the capture.
+        ' the crop, and the window is repainted without it before the UI thread is blocked for one
+        ' second and the capture is taken.
         HideShowProgressBar(False)
+        Application.DoEvents()
         Sleep(1000)
         Dim inputImage As Image
         Dim dstGraphic As Graphics
@@ -574,6 +576,7 @@ Public Class GPSMoviePlayer
             MsgBox("In older versions of Windows Media Player, you will need to turn off video overlays. Click ""Tools,"" then ""Options."" In the Options window, click the ""Performance"" tab, then click the ""Advanced"" button. Under ""Video Acceleration,"" click in the checkbox to remove the check from the ""Use Overlays"" option.")
         End If
         HideShowProgressBar(False)
+        Application.DoEvents()
         Dim dstGraphic As Graphics
 
         ' Take a screenshot of a particular window
@@ -608,6 +611,7 @@ Public Class GPSMoviePlayer
         ' Draw portion of the screen
         dstGraphic.DrawImage(newimage, unCag, rect, GraphicsUnit.Pixel)
         pDocument.DefaultPageSettings.Landscape = True
+        RemoveHandler pDocument.PrintPage, AddressOf pDocument_PrintPage
         AddHandler pDocument.PrintPage, AddressOf pDocument_PrintPage
         DlgPrintPreview.PrintPreviewControl.Document = pDocument
         DlgPrintPreview.ShowDialog()
@@ -637,8 +641,8 @@ Public Class GPSMoviePlayer
         rect.Height = pickedPrintImage.Height
         unCag.X = pointF.X
         unCag.Y = pointF.Y
-        unCag.Width = pickedPrintImage.Width * s1 / 100
-        unCag.Height = pickedPrintImage.Height * s1 / 100
+        unCag.Width = sizeF.Width
+        unCag.Height = sizeF.Height
         e.Graphics.DrawImage(pickedPrintImage, unCag, rect, GraphicsUnit.Pixel)
 
     End Sub
@@ -974,7 +978,7 @@ Public Class GPSMoviePlayer
     ''' <summary>
     ''' Acts only once the file's start GPS tag is loaded. showingGPSMapFilePath is set only then,
     ''' so callers keep retrying until the tags arrive. When isAdjuctChinaGPS is on, the start point
-    ''' comes from GPSAdjustWorker and not from startTag.
+    ''' is startTag as adjusted by GPSAdjustWorker.
     ''' </summary>
     Private Sub ShowFileGoogleMap(movieFilePath As String)
         If FileGPSTagTable.ContainsKey(movieFilePath) Then
@@ -992,6 +996,7 @@ Public Class GPSMoviePlayer
 
                 If isAdjuctChinaGPS Then
                     If GPSAdjustWorker.IsBusy = False Then
+                        LatesGPSTag = startTag
                         GPSAdjustWorker.RunWorkerAsync()
                     End If
 
@@ -1200,10 +1205,11 @@ Public Class GPSMoviePlayer
                         Else
                             If isAdjuctChinaGPS Then
                                 ' An AdjLatitude of 0 marks a tag with no adjusted position yet.
-                                ' The worker is started to fetch one, and the map is left as it is
-                                ' on this tick.
+                                ' The worker is started to fetch one for this tag, and the map is
+                                ' left as it is on this tick.
                                 If curGPSTag.AdjLatitude = 0 Then
                                     If GPSAdjustWorker.IsBusy = False Then
+                                        LatesGPSTag = curGPSTag
                                         GPSAdjustWorker.RunWorkerAsync()
                                     End If
                                 Else
@@ -1325,6 +1331,10 @@ Public Class GPSMoviePlayer
         gpspeed.InterpolationMode = System.Drawing.Drawing2D.InterpolationMode.HighQualityBicubic
         gpspeed.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.HighQuality
         gpspeed.DrawImage(newimage, R1, R1, GraphicsUnit.Pixel)
+        gpspeed.Dispose()
+        dstGraphic.Dispose()
+        blueP.Dispose()
+        newimage.Dispose()
 
     End Sub
 
@@ -1716,7 +1726,7 @@ Public Class GPSMoviePlayer
                     firePGZ.X = (i - beginN) * GSensorGPUnitWidth
                     firePGZ.Y = (-(curGSensor.AccZ * GSensorGPUnitHeight) + GSensorGPZeroY)
 
-                    If i = 0 Then
+                    If i = beginN Then
                         lastPointX = firePGX
                     Else
                         Dim nextPointX As Point = firePGX
@@ -1724,14 +1734,14 @@ Public Class GPSMoviePlayer
                         lastPointX = firePGX
                     End If
 
-                    If i = 0 Then
+                    If i = beginN Then
                         lastPointY = firePGY
                     Else
                         Dim nextPointY As Point = firePGY
                         dstGraphic.DrawLine(penYellow, lastPointY, nextPointY)
                         lastPointY = firePGY
                     End If
-                    If i = 0 Then
+                    If i = beginN Then
                         lastPointZ = firePGZ
                     Else
                         Dim nextPointZ As Point = firePGZ
@@ -1750,6 +1760,11 @@ Public Class GPSMoviePlayer
                 ' The graph is drawn through the Graphics cached from CreateGraphics, so it is not
                 ' kept when the control repaints. It reappears only on the next worker run.
                 gp.DrawImage(newimage, v1, v1, GraphicsUnit.Pixel)
+                For Each pen As Pen In {penBlack, penWhile, penRed, penYellow, penBlue}
+                    pen.Dispose()
+                Next
+                dstGraphic.Dispose()
+                newimage.Dispose()
             End If
         End If
 

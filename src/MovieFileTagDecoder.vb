@@ -46,8 +46,8 @@ Public Class MovieFileTagDecoder
                 End If
             End If
 
-            ' A GPGGA record passes this check, but only RMC fields are decoded below, so it is
-            ' stored with only its time set.
+            ' A GPGGA record passes this check, but only RMC fields are decoded below, so it is not
+            ' stored as a fix; its sensor item is still read.
             If (sItemsGPS(0).ToString() = "$BEGIN$GPRMC" Or sItemsGPS(0).ToString() = "$BEGIN$GPGGA") Then
 
                 Dim bIsValied As Boolean = True
@@ -136,6 +136,8 @@ Public Class MovieFileTagDecoder
                     If Double.TryParse(sItemsGPS(8), NumStyle, NumCulture, tmp) Then
                         tmpGPSTag.Direction = Double.Parse(sItemsGPS(8), NumStyle, NumCulture)
                     End If
+                Else
+                    bIsValied = False
                 End If
                 ' The sensor item must contain "SENSOR" and at least four ':' parts, in the form
                 ' "name:x:y:z".

@@ -35,6 +35,16 @@ Public Class MovieFileTagDecoderTests
     End Sub
 
     <Fact>
+    Public Sub AGgaRecordIsNoFixAndLeavesItsSlotToTheRmcFix()
+        Dim info As MovieFileTagInfo = Decode(
+            "$BEGIN$GPGGA,123000,2232.0000,N,11400.0000,E,1,08,0.9,10.0,M,0.0,M,,;NAME:900000;SENSOR:0.3:0.2:0.1$END",
+            SampleMovie.Fix(900000, "2233.0000", "N", "11400.0000", "E"))
+        Assert.Equal(22 + 33 / 60, CType(info.GPSTagList(100L), GPSTag).Latitude, 6)
+        Assert.Same(info.GPSTagList(100L), info.StartGPSTag)
+        Assert.Equal(0.3, CType(info.GSensorTagList(50L), GSensorTag).AccX)
+    End Sub
+
+    <Fact>
     Public Sub AStandaloneSensorRecordIsKeyedBy200Milliseconds()
         Dim tags As MovieFileTagInfo = Decode("$BEGINGSENSOR:0.1:0.2:0.3;NAME:180000$END")
         Dim sample As GSensorTag = tags.GSensorTagList(10L)

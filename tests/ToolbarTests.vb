@@ -86,7 +86,7 @@ Public Class ToolbarTests
     <Fact>
     Public Sub APrintedFrameIsScaledUntilItFitsThePage()
         ' The rule's own example: a 643 x 385 frame at 96 dpi on a page 1100 wide stops at s1 = 164,
-        ' drawn 643 * 164 / 100 = 1055 wide.
+        ' drawn 643 * 164 / 96 = 1098 by 385 * 164 / 96 = 658 in the middle of the page.
         Dim frame As New Bitmap(643, 385)
         frame.SetResolution(96, 96)
         Using g As Graphics = Graphics.FromImage(frame)
@@ -99,11 +99,13 @@ Public Class ToolbarTests
             Dim args As New PrintPageEventArgs(g, New Rectangle(0, 0, 1100, 850), New Rectangle(0, 0, 1100, 850), New PageSettings())
             GetType(GPSMoviePlayer).GetMethod("pDocument_PrintPage", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(player, {Nothing, args})
         End Using
-        Dim middle As Integer = 96 + 631 \ 2
-        Assert.Equal(Color.Red.ToArgb(), page.GetPixel(1050, middle).ToArgb())
-        Assert.Equal(Color.White.ToArgb(), page.GetPixel(1062, middle).ToArgb())
+        Dim middle As Integer = 96 + 658 \ 2
+        Assert.Equal(Color.Red.ToArgb(), page.GetPixel(2, middle).ToArgb())
+        Assert.Equal(Color.Red.ToArgb(), page.GetPixel(1097, middle).ToArgb())
         Assert.Equal(Color.White.ToArgb(), page.GetPixel(500, 90).ToArgb())
         Assert.Equal(Color.Red.ToArgb(), page.GetPixel(500, 100).ToArgb())
+        Assert.Equal(Color.Red.ToArgb(), page.GetPixel(500, 750).ToArgb())
+        Assert.Equal(Color.White.ToArgb(), page.GetPixel(500, 760).ToArgb())
     End Sub
 
 End Class

@@ -9,5 +9,5 @@ int RegisterHotKey(void *hwnd, int id, int fsModifiers, int vk) { return 1; }
 
 int UnregisterHotKey(void *hwnd, int id) { return 1; }
 
-/* The form declares dwMilliseconds As Long, a 64-bit value. */
-void Sleep(int64_t dwMilliseconds) { usleep((useconds_t)(dwMilliseconds * 1000)); }
+/* dwMilliseconds is a 32-bit DWORD, declared As Integer by the form. */
+void Sleep(uint32_t dwMilliseconds) { usleep((useconds_t)dwMilliseconds * 1000); }
