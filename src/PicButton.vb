@@ -136,7 +136,9 @@ Public Class PicButton
     Private Sub MyPic_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyPic.MouseUp
         If Not newHoverImage Is Nothing Then
             MyPic.Image = newHoverImage
-
+        Else
+            ' As in MouseEnter, with no hover image the normal image is shown.
+            MyPic.Image = newNormalImage
         End If
 
         btnState = 1

@@ -48,10 +48,10 @@ Public Class PicScrollBar
             newBtnClickedImg = My.Resources.scrollbarbtn_c
         End If
 
-        ' Pixel length that click and drag positions are divided by. Example: width 632 gives a
-        ' track of 626, and with a 14-pixel thumb this is 626 - 28 + 3 = 601. It is computed only
-        ' here, so it keeps the load-time width after a resize.
-        scrollwidth = PicBoxBg.Width - 2 * PicBoxScrollBtn.Width + borderwidth
+        ' Pixel length that click and drag positions are divided by and the thumb is placed along:
+        ' the thumb's way from the left end to the right end. Example: width 632 gives a track of
+        ' 626, and with a 14-pixel thumb this is 626 + 6 - 14 = 618. Resize computes it again.
+        scrollwidth = PicBoxBg.Width + 2 * borderwidth - PicBoxScrollBtn.Width
         SetBtnCurPosition()
     End Sub
 
@@ -169,9 +169,9 @@ Public Class PicScrollBar
     ''' 根据百分比设置当前位置
     ''' </summary>
     Private Sub SetBtnCurPosition()
-        ' The thumb's left edge is Width * position / MaxValue. Example: width 632, position 50,
-        ' max 100 gives 316. MaxValue must not be zero.
-        Me.PicBoxScrollBtn.Location = New Point(CInt(Me.Width * (newCurrentPosition / newMaxValue)), PicBoxScrollBtn.Location.Y)
+        ' The thumb's left edge is scrollwidth * position / MaxValue, as click and drag read it.
+        ' Example: scrollwidth 618, position 50, max 100 gives 309. MaxValue must not be zero.
+        Me.PicBoxScrollBtn.Location = New Point(CInt(scrollwidth * (newCurrentPosition / newMaxValue)), PicBoxScrollBtn.Location.Y)
         ' Keeps the whole thumb inside the control.
         If PicBoxScrollBtn.Right > Me.Width Then
             PicBoxScrollBtn.Left = Me.Width - PicBoxScrollBtn.Width
@@ -206,8 +206,8 @@ Public Class PicScrollBar
                     locationChanged.X = PicBoxBg.Location.X + PicBoxBg.Width + borderwidth - PicBoxScrollBtn.Width
                 End If
 
-                ' Snaps to a multiple of ScrollStep. Example: x 300, scrollwidth 601, max 100,
-                ' step 1 gives 49.9, which rounds to 50. ScrollStep must not be zero.
+                ' Snaps to a multiple of ScrollStep. Example: x 300, scrollwidth 618, max 100,
+                ' step 1 gives 48.5, which rounds to 49. ScrollStep must not be zero.
                 newCurrentPosition = CInt(locationChanged.X / scrollwidth * newMaxValue / newScrollStep) * newScrollStep
                 If newCurrentPosition > newMaxValue Then
                     newCurrentPosition = newMaxValue
@@ -269,11 +269,11 @@ Public Class PicScrollBar
     ''' 背景按下的时候
     ''' </summary>
     Private Sub PicBoxBg_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PicBoxBg.MouseDown
-        ' The X position is relative to the track. Unlike in a drag, the value is not clamped to
-        ' MinValue or MaxValue here. SetBtnCurPosition only keeps the thumb inside the control.
+        ' The X position is relative to the track. As in a drag, CurrentPosition clamps the value
+        ' to MinValue and MaxValue.
         Dim x As Integer = e.Location.X - borderwidth
 
-        newCurrentPosition = CInt(x / scrollwidth * newMaxValue / newScrollStep) * newScrollStep
+        CurrentPosition = CInt(x / scrollwidth * newMaxValue / newScrollStep) * newScrollStep
         SetBtnCurPosition()
         PicBoxScrollBtn.Image = newBtnImg
         RaiseEvent ScrollClicked(Me, e)
@@ -286,7 +286,7 @@ Public Class PicScrollBar
         ' The played area has the same Left as the track after Load, so the same mapping applies.
         Dim x As Integer = e.Location.X - borderwidth
 
-        newCurrentPosition = CInt(x / scrollwidth * newMaxValue / newScrollStep) * newScrollStep
+        CurrentPosition = CInt(x / scrollwidth * newMaxValue / newScrollStep) * newScrollStep
         SetBtnCurPosition()
         PicBoxScrollBtn.Image = newBtnImg
         RaiseEvent ScrollClicked(Me, e)
@@ -294,10 +294,11 @@ Public Class PicScrollBar
 
     Private Sub PicScrollBar_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         PicBoxBg.Height = Me.Height
-        ' Unlike Load, the track now spans the full width without the border insets.
-        PicBoxBg.Width = Me.Width
+        ' As in Load, the track is inset by borderwidth on each side.
+        PicBoxBg.Width = Me.Width - 2 * borderwidth
         PicBoxScrollBtn.Height = Me.Height
         BorderRight.Left = Me.Width - borderwidth
+        scrollwidth = PicBoxBg.Width + 2 * borderwidth - PicBoxScrollBtn.Width
 
     End Sub
 

@@ -56,8 +56,8 @@ Public Class RoundPanel
 			Return mBorder
 		End Get
 		Set(ByVal Value As Integer)
-			' There is no repaint here, so a new width shows only at the next paint.
 			mBorder = Value
+			Refresh()
 		End Set
 	End Property
 
@@ -73,10 +73,11 @@ Public Class RoundPanel
 
 	''' <summary>
 	''' radius is passed as the arc's bounding-box size, so each corner curve spans radius pixels
-	''' across. The left and top edges sit one pixel outside rect. The segments run clockwise and
-	''' the path joins them with straight lines.
+	''' across; it is at least 1, since an arc needs a size. The left and top edges sit one pixel
+	''' outside rect. The segments run clockwise and the path joins them with straight lines.
 	''' </summary>
 	Private Function CreateRound(ByVal rect As Rectangle, ByVal radius As Integer) As Drawing2D.GraphicsPath
+		radius = Math.Max(radius, 1)
 		Dim path As New Drawing2D.GraphicsPath
 		path.AddLine(rect.Left + radius - 1, rect.Top - 1, rect.Right - radius, rect.Top - 1)
 		path.AddArc(rect.Right - radius, rect.Top - 1, radius, radius, 270, 90)
@@ -100,7 +101,8 @@ Public Class RoundPanel
 		Dim path As Drawing2D.GraphicsPath = CreateRound(rect, mMatrixRound)
 
 		e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
-		e.Graphics.FillPath(New SolidBrush(mBorderColor), path)
+		Dim borderBrush As New SolidBrush(mBorderColor)
+		e.Graphics.FillPath(borderBrush, path)
 
 		' Example: Width 100 with margins of 3 gives an outer box 94 wide at x 3. Border 2 then
 		' gives an inner box 90 wide at x 5, drawn with corners of MatrixRound - 2 (8 gives 6).
@@ -108,14 +110,20 @@ Public Class RoundPanel
 		Dim path2 As Drawing2D.GraphicsPath = CreateRound(rect2, mMatrixRound - 2)
 
 		e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
-		e.Graphics.FillPath(New SolidBrush(mInsideBackColor), path2)
-
+		Dim insideBrush As New SolidBrush(mInsideBackColor)
+		e.Graphics.FillPath(insideBrush, path2)
+		borderBrush.Dispose()
+		insideBrush.Dispose()
+		path.Dispose()
+		path2.Dispose()
+		MyBase.OnPaint(e)
 	End Sub
 
 	''' <summary>
 	''' Repaints straight away because the rounded shape depends on the size.
 	''' </summary>
 	Protected Overrides Sub OnResize(ByVal e As System.EventArgs)
+		MyBase.OnResize(e)
 		Me.Refresh()
 	End Sub
 

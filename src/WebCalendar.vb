@@ -92,22 +92,22 @@ Public Class WebCalendar
 			& "{" & vbCrLf _
 			& "if (arrTime.length==0)" & vbCrLf _
 			& "{" & vbCrLf _
-			& "var newDate=new Date(arrDate[0],arrDate[1],arrDate[2]);" & vbCrLf _
+			& "var newDate=new Date(arrDate[0],arrDate[1]-1,arrDate[2]);" & vbCrLf _
 			& "}" & vbCrLf _
 			& "if (arrTime.length==1)" & vbCrLf _
 			& "{" & vbCrLf _
-			& "var newDate=new Date(arrDate[0],arrDate[1],arrDate[2],arrTime[0]);" & vbCrLf _
+			& "var newDate=new Date(arrDate[0],arrDate[1]-1,arrDate[2],arrTime[0]);" & vbCrLf _
 			& "}" & vbCrLf _
 			& "if (arrTime.length==2)" & vbCrLf _
 			& "{" & vbCrLf _
-			& "var newDate=new Date(arrDate[0],arrDate[1],arrDate[2],arrTime[0],arrTime[1]);" & vbCrLf _
+			& "var newDate=new Date(arrDate[0],arrDate[1]-1,arrDate[2],arrTime[0],arrTime[1]);" & vbCrLf _
 			& "}" & vbCrLf _
 			& "if (arrTime.length>2)" & vbCrLf _
 			& "{" & vbCrLf _
-			& "var newDate=new Date(arrDate[0],arrDate[1],arrDate[2],arrTime[0],arrTime[1],arrTime[2]);" & vbCrLf _
+			& "var newDate=new Date(arrDate[0],arrDate[1]-1,arrDate[2],arrTime[0],arrTime[1],arrTime[2]);" & vbCrLf _
 			& "}" & vbCrLf _
 			& "}else{" & vbCrLf _
-			& "var newDate=new Date(arrDate[0],arrDate[1],arrDate[2])" & vbCrLf _
+			& "var newDate=new Date(arrDate[0],arrDate[1]-1,arrDate[2])" & vbCrLf _
 			& "}" & vbCrLf _
 			& "}" & vbCrLf _
 			& vbTab _
@@ -143,7 +143,7 @@ Public Class WebCalendar
 			& "if (IsDate(Init_Date)) {" & vbCrLf _
 			& "gdCurDate = StringToDate(Init_Date);" & vbCrLf _
 			& "var giDay = gdCurDate.getDate();" & vbCrLf _
-			& "var giMonth = gdCurDate.getMonth();" & vbCrLf _
+			& "var giMonth = gdCurDate.getMonth()+1;" & vbCrLf _
 			& "var giYear = gdCurDate.getFullYear();" & vbCrLf _
 			& "if (giMonth==0) {" & vbCrLf _
 			& "giMonth=12" & vbCrLf _
@@ -534,7 +534,7 @@ Public Class WebCalendar
 			& "if (withRecordDate[j]!='') {" & vbCrLf _
 			& "var giRecordedDate = StringToDate(withRecordDate[j]);" & vbCrLf _
 			& "var giRecordedDay = giRecordedDate.getDate();" & vbCrLf _
-			& "var giRecordedMonth = giRecordedDate.getMonth();" & vbCrLf _
+			& "var giRecordedMonth = giRecordedDate.getMonth()+1;" & vbCrLf _
 			& "var giRecordedYear = giRecordedDate.getFullYear();" & vbCrLf _
 			& "//alert(giRecordedYear + '-' + giRecordedMonth  + '-' + giRecordedDay + ':'  + iYear + '-' + iMonth  + '-' + myMonth[w+1][d]);" & vbCrLf _
 			& "if (giRecordedYear==iYear&&giRecordedMonth==iMonth&&giRecordedDay==myMonth[w+1][d]) {" & vbCrLf _
@@ -546,6 +546,7 @@ Public Class WebCalendar
 			& "}" & vbCrLf _
 			& "}" & vbCrLf _
 			& "}" & vbCrLf _
+			& "if (giYear==iYear&&giMonth==iMonth&&giDay==myMonth[w+1][d]) bgColor=gcselectedBG;" & vbCrLf _
 			& "}" & vbCrLf _
 			& "}" & vbCrLf _
 			& "}" & vbCrLf _

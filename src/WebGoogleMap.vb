@@ -116,8 +116,8 @@ Public Class WebGoogleMap
               "     userMarker.setPosition(backToPos);  " & vbCrLf & _
               "   }catch(e){}} " & vbCrLf & _
               "   function resizemap() { " & vbCrLf & _
-              "     document.getElementById(""map_canvas"").style.Width=" & mapWidth.ToString & "; " & vbCrLf & _
-              "     document.getElementById(""map_canvas"").style.Height=" & mapHeight.ToString & "; " & vbCrLf & _
+              "     document.getElementById(""map_canvas"").style.width=""" & mapWidth.ToString & "px""; " & vbCrLf & _
+              "     document.getElementById(""map_canvas"").style.height=""" & mapHeight.ToString & "px""; " & vbCrLf & _
               "   } " & vbCrLf & _
               " </script> " & vbCrLf & _
               " </head> " & vbCrLf & _

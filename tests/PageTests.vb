@@ -1,5 +1,7 @@
 Imports System.Globalization
+Imports System.Text.RegularExpressions
 Imports System.Threading
+Imports Jint
 
 Public Class PageTests
 
@@ -41,6 +43,61 @@ Public Class PageTests
             Assert.Contains("id=""" & id & """", page)
         Next
         Assert.Contains("hid_selectedDate.value = gdCtrl.value;", page)
+    End Sub
+
+    ''' <summary>
+    ''' The few page elements that the calendar's scripts use, as plain objects: the year and month
+    ''' lists, the 42 day cells with their texts, the popup and the host's fields.
+    ''' </summary>
+    Private Const CalendarElements As String = "
+        var window = {}, selectClicks = 0;
+        function List(first, count) {
+            var list = { value: '', options: [], length: count };
+            for (var k = 0; k < count; k++) list.options.push({ value: String(first + k), set selected(on) { if (on) list.value = this.value; } });
+            return list;
+        }
+        var tbSelYear = List(2010, 20), tbSelMonth = List(1, 12), cellText = [], calCell = [];
+        for (var k = 0; k < 42; k++) {
+            cellText.push({ innerText: '', color: '', style: {} });
+            calCell.push({ isRecordedDate: 0, bgColor: '', children: { cellText: cellText[k] } });
+        }
+        var document = { write: function () {}, all: { txt_recordedDate: { value: '' }, tags: function () { return { length: 0 }; },
+            txt1: { value: '', offsetLeft: 0, offsetTop: 0, offsetHeight: 0, offsetParent: { tagName: 'BODY' } } } };
+        var VicPopCal = { style: {}, offsetWidth: 0, offsetHeight: 0 };
+        var hid_selectedDate = { value: '' }, btn_selectDate = { click: function () { selectClicks++; } };
+        function cellOf(day) { for (var k = 0; k < 42; k++) if (cellText[k].color != gcGray && cellText[k].innerText == day) return calCell[k]; }"
+
+    ''' <summary>
+    ''' Runs the calendar page for the day as a browser would (its scripts, then its onload), then
+    ''' writes the recorded dates and clicks the refresh button as the host does.
+    ''' </summary>
+    Private Shared Function ShownCalendar(day As Date, recordedDates As String) As Engine
+        Dim script As New Engine()
+        script.Execute(CalendarElements)
+        For Each block As Match In Regex.Matches(WebCalendar.BuildCalendar(day), "<SCRIPT>(.*?)</SCRIPT>", RegexOptions.Singleline)
+            script.Execute(block.Groups(1).Value)
+        Next
+        script.Execute("fload(); document.all.txt_recordedDate.value = '" & recordedDates & "'; refreshRecordedDate();")
+        Return script
+    End Function
+
+    <Fact>
+    Public Sub TheCalendarShowsTheDateMarksTheRecordedDaysAndReportsTheChosenDay()
+        Dim calendar As Engine = ShownCalendar(New Date(2024, 1, 31), "2024-01-05,2024-01-31")
+        Assert.Equal("2024-1", calendar.Evaluate("tbSelYear.value + '-' + tbSelMonth.value").ToString())
+        Assert.Equal("blue", calendar.Evaluate("cellOf(31).bgColor").ToString())
+        Assert.Equal("red", calendar.Evaluate("cellOf(5).bgColor").ToString())
+        Assert.Equal("#000000", calendar.Evaluate("cellOf(6).bgColor").ToString())
+        calendar.Execute("fSetSelected(cellOf(15));")
+        Assert.Equal("2024-01-15", calendar.Evaluate("hid_selectedDate.value").ToString())
+        Assert.Equal("1", calendar.Evaluate("selectClicks").ToString())
+    End Sub
+
+    <Fact>
+    Public Sub RecordedDaysInDecemberAreMarked()
+        Dim calendar As Engine = ShownCalendar(New Date(2024, 12, 20), "2024-12-05")
+        Assert.Equal("2024-12", calendar.Evaluate("tbSelYear.value + '-' + tbSelMonth.value").ToString())
+        Assert.Equal("red", calendar.Evaluate("cellOf(5).bgColor").ToString())
     End Sub
 
 End Class

@@ -138,7 +138,7 @@ Public Class PlayerJobsTests
     ''' A mouse press on a bar's track at the given share of its scroll length.
     ''' </summary>
     Private Shared Sub PressTrack(bar As PicScrollBar, share As Double)
-        Dim scrollLength As Integer = bar.PicBoxBg.Width - 2 * bar.PicBoxScrollBtn.Width + 3
+        Dim scrollLength As Integer = bar.Width - bar.PicBoxScrollBtn.Width
         FormDriver.Raise(bar.PicBoxBg, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 3 + CInt(share * scrollLength), 5, 0))
     End Sub
 
