@@ -379,10 +379,10 @@ Public Class GPSMoviePlayer
 
     End Sub
 
-    Private Sub PicBtnStop_Load(sender As Object, e As System.EventArgs) Handles PicBtnStop.BtnClick
+    Private Sub PicBtnStop_BtnClick(sender As Object, e As System.EventArgs) Handles PicBtnStop.BtnClick
         StopSong()
     End Sub
-    Private Sub PicBtnBackward_Load(sender As Object, e As System.EventArgs) Handles PicBtnBackward.BtnClick
+    Private Sub PicBtnBackward_BtnClick(sender As Object, e As System.EventArgs) Handles PicBtnBackward.BtnClick
         If PlayerControl.currentMedia Is Nothing Then
             Return
         End If
@@ -525,7 +525,7 @@ Public Class GPSMoviePlayer
 
         ' Portion to crop
         Dim rect As New Rectangle(0, 0, 0, 0)
-        Dim unCag As New Rectangle(0, 0, 0, 0)
+        Dim destRect As New Rectangle(0, 0, 0, 0)
 
         inputImage = New Bitmap(PlayerControl.Width, PlayerControl.Height)
         dstGraphic = Graphics.FromImage(inputImage)
@@ -534,31 +534,31 @@ Public Class GPSMoviePlayer
         rect.Y = lp.Y
         rect.Width = PlayerControl.Width
         rect.Height = PlayerControl.Height
-        unCag.X = 0
-        unCag.Y = 0
-        unCag.Width = PlayerControl.Width
-        unCag.Height = PlayerControl.Height
+        destRect.X = 0
+        destRect.Y = 0
+        destRect.Width = PlayerControl.Width
+        destRect.Height = PlayerControl.Height
         ' Set picture drawing parameters
         dstGraphic.InterpolationMode = System.Drawing.Drawing2D.InterpolationMode.HighQualityBicubic
         dstGraphic.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.HighQuality
 
         ' Draw portion of the screen
-        dstGraphic.DrawImage(newimage, unCag, rect, GraphicsUnit.Pixel)
+        dstGraphic.DrawImage(newimage, destRect, rect, GraphicsUnit.Pixel)
 
         ' Show The Dialog 
-        Dim ptag As String = ""
-        Dim dfl As Date = Date.Now
+        Dim snapFilePath As String = ""
+        Dim snapTime As Date = Date.Now
         If FileGPSTagTable.ContainsKey(PlayerControl.URL) Then
             ' The default file name is the moment in the recording, which is the recorded start
             ' plus the play position. When the file has no tag entry, the current time is used.
-            dfl = DateAdd(DateInterval.Second, PlayerControl.Ctlcontrols.currentPosition, FileGPSTagTable(PlayerControl.URL).RecordedDate)
+            snapTime = DateAdd(DateInterval.Second, PlayerControl.Ctlcontrols.currentPosition, FileGPSTagTable(PlayerControl.URL).RecordedDate)
         End If
-        SaveSnapDialog.FileName = dfl.ToString("yyyyMMddHHmmss") & ".jpg"
+        SaveSnapDialog.FileName = snapTime.ToString("yyyyMMddHHmmss") & ".jpg"
         If SaveSnapDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            ptag = SaveSnapDialog.FileName
+            snapFilePath = SaveSnapDialog.FileName
         End If
-        If Not String.IsNullOrEmpty(ptag) Then
-            inputImage.Save(ptag, System.Drawing.Imaging.ImageFormat.Jpeg)
+        If Not String.IsNullOrEmpty(snapFilePath) Then
+            inputImage.Save(snapFilePath, System.Drawing.Imaging.ImageFormat.Jpeg)
         End If
         newimage.Dispose()
 
@@ -590,7 +590,7 @@ Public Class GPSMoviePlayer
 
         ' Portion to crop
         Dim rect As New Rectangle(0, 0, 0, 0)
-        Dim unCag As New Rectangle(0, 0, 0, 0)
+        Dim destRect As New Rectangle(0, 0, 0, 0)
 
         ' The frame carries the screen's resolution, which pDocument_PrintPage divides by.
         pickedPrintImage = New Bitmap(PlayerControl.Width, PlayerControl.Height, CreateGraphics())
@@ -600,16 +600,16 @@ Public Class GPSMoviePlayer
         rect.Y = lp.Y
         rect.Width = PlayerControl.Width
         rect.Height = PlayerControl.Height
-        unCag.X = 0
-        unCag.Y = 0
-        unCag.Width = PlayerControl.Width
-        unCag.Height = PlayerControl.Height
+        destRect.X = 0
+        destRect.Y = 0
+        destRect.Width = PlayerControl.Width
+        destRect.Height = PlayerControl.Height
         ' Set picture drawing parameters
         dstGraphic.InterpolationMode = System.Drawing.Drawing2D.InterpolationMode.HighQualityBicubic
         dstGraphic.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.HighQuality
 
         ' Draw portion of the screen
-        dstGraphic.DrawImage(newimage, unCag, rect, GraphicsUnit.Pixel)
+        dstGraphic.DrawImage(newimage, destRect, rect, GraphicsUnit.Pixel)
         pDocument.DefaultPageSettings.Landscape = True
         RemoveHandler pDocument.PrintPage, AddressOf pDocument_PrintPage
         AddHandler pDocument.PrintPage, AddressOf pDocument_PrintPage
@@ -633,17 +633,17 @@ Public Class GPSMoviePlayer
         ' Centres the scaled frame on the page.
         Dim pointF As PointF = New PointF(((e.PageBounds.Width - sizeF.Width) / 2), ((e.PageBounds.Height - sizeF.Height) / 2))
         Dim rect As New Rectangle(0, 0, 0, 0)
-        Dim unCag As New Rectangle(0, 0, 0, 0)
+        Dim destRect As New Rectangle(0, 0, 0, 0)
 
         rect.X = 0
         rect.Y = 0
         rect.Width = pickedPrintImage.Width
         rect.Height = pickedPrintImage.Height
-        unCag.X = pointF.X
-        unCag.Y = pointF.Y
-        unCag.Width = sizeF.Width
-        unCag.Height = sizeF.Height
-        e.Graphics.DrawImage(pickedPrintImage, unCag, rect, GraphicsUnit.Pixel)
+        destRect.X = pointF.X
+        destRect.Y = pointF.Y
+        destRect.Width = sizeF.Width
+        destRect.Height = sizeF.Height
+        e.Graphics.DrawImage(pickedPrintImage, destRect, rect, GraphicsUnit.Pixel)
 
     End Sub
     Private Sub HideShowProgressBar(ByVal IsShow As Boolean)
@@ -667,12 +667,12 @@ Public Class GPSMoviePlayer
                     End If
                     If Not FileGPSTagTable.ContainsKey(fName(i).ToString()) Then
                         Dim fi As New FileInfo(fName(i))
-                        Dim tgIndo As New MovieFileTagInfo
-                        tgIndo.FileFullPathName = fName(i).ToString()
-                        tgIndo.FileName = fi.Name.ToString()
-                        tgIndo.RecordedDate = GetMovieStartDateByName(fi.Name.ToString(), fi)
-                        tgIndo.RecordedLength = GetMp4Duration(fName(i).ToString())
-                        FileGPSTagTable.Add(fName(i).ToString(), tgIndo)
+                        Dim tagInfo As New MovieFileTagInfo
+                        tagInfo.FileFullPathName = fName(i).ToString()
+                        tagInfo.FileName = fi.Name.ToString()
+                        tagInfo.RecordedDate = GetMovieStartDateByName(fi.Name.ToString(), fi)
+                        tagInfo.RecordedLength = GetMp4Duration(fName(i).ToString())
+                        FileGPSTagTable.Add(fName(i).ToString(), tagInfo)
                     End If
 
                 Next
@@ -778,12 +778,12 @@ Public Class GPSMoviePlayer
                     If System.IO.File.Exists(movfileList(i).ToString()) Then
                         If Not FileGPSTagTable.ContainsKey(movfileList(i).ToString()) Then
                             Dim fi As New FileInfo(movfileList(i))
-                            Dim tgIndo As New MovieFileTagInfo
-                            tgIndo.FileFullPathName = movfileList(i).ToString()
-                            tgIndo.FileName = fi.Name.ToString()
-                            tgIndo.RecordedDate = GetMovieStartDateByName(fi.Name.ToString(), fi)
-                            tgIndo.RecordedLength = GetMp4Duration(movfileList(i).ToString())
-                            FileGPSTagTable.Add(movfileList(i).ToString(), tgIndo)
+                            Dim tagInfo As New MovieFileTagInfo
+                            tagInfo.FileFullPathName = movfileList(i).ToString()
+                            tagInfo.FileName = fi.Name.ToString()
+                            tagInfo.RecordedDate = GetMovieStartDateByName(fi.Name.ToString(), fi)
+                            tagInfo.RecordedLength = GetMp4Duration(movfileList(i).ToString())
+                            FileGPSTagTable.Add(movfileList(i).ToString(), tagInfo)
                         End If
                     Else
                         movfileList.RemoveAt(i)
@@ -910,14 +910,14 @@ Public Class GPSMoviePlayer
         binaryReader.BaseStream.Position = 0
         Try
             Dim buff As Byte() = binaryReader.ReadBytes(1000)
-            Dim valus As Int32 = 1
+            Dim startAt As Int32 = 1
             Dim mvhdatombegin As Int32 = 0
             Dim AtomVersion As Int64 = 0
             Dim CreationTime As Int64 = 0
             Dim Timescale As Int64 = 0
             Dim Duration As Int64 = 0
 
-            mvhdatombegin = FindText(valus, buff, "mvhd")
+            mvhdatombegin = FindText(startAt, buff, "mvhd")
             If Not mvhdatombegin = 0 And Not mvhdatombegin = -1 Then
                 'start read mvhd atom
                 'Version
@@ -1308,23 +1308,23 @@ Public Class GPSMoviePlayer
 
         dstGraphic.DrawImage(PictureBoxSpeedClock.Image, R1, R1, GraphicsUnit.Pixel)
 
-        Dim blueP As New Pen(Color.Red, 4)
+        Dim needlePen As New Pen(Color.Red, 4)
         Dim cirCenter As Point
         cirCenter.X = 82
         cirCenter.Y = 82
 
-        Dim spit As Int32 = 42
+        Dim needleLength As Int32 = 42
 
         Dim PI As Double = 3.14159
         ' The needle angle is 90 + 1.2 * (110 - speed) degrees. 110 points straight up and 0 gives
         ' 222 degrees, down and to the left. Each unit is 1.2 degrees.
         Dim ang As Double = (90 + (1.2 * (110 - kmhspeed))) * PI / 180
-        Dim secondSpit As Point
-        secondSpit.X = cirCenter.X + Math.Cos(ang) * spit
+        Dim needleTip As Point
+        needleTip.X = cirCenter.X + Math.Cos(ang) * needleLength
         ' Screen Y grows downward, so the sine is subtracted.
-        secondSpit.Y = cirCenter.Y - Math.Sin(ang) * spit
+        needleTip.Y = cirCenter.Y - Math.Sin(ang) * needleLength
 
-        dstGraphic.DrawLine(blueP, cirCenter, secondSpit)
+        dstGraphic.DrawLine(needlePen, cirCenter, needleTip)
         ' This is drawn through CreateGraphics and not set as Image, so a repaint of the
         ' PictureBox shows the bare dial again.
         gpspeed = PictureBoxSpeedClock.CreateGraphics()
@@ -1333,7 +1333,7 @@ Public Class GPSMoviePlayer
         gpspeed.DrawImage(newimage, R1, R1, GraphicsUnit.Pixel)
         gpspeed.Dispose()
         dstGraphic.Dispose()
-        blueP.Dispose()
+        needlePen.Dispose()
         newimage.Dispose()
 
     End Sub
@@ -1488,14 +1488,14 @@ Public Class GPSMoviePlayer
                 binaryReader.BaseStream.Position = readEndPosition
                 buff = binaryReader.ReadBytes(FileReadBufferSize)
                 Dim targetStr As String = ""
-                Dim valus As Int32 = 1
+                Dim startAt As Int32 = 1
                 Dim pos As Int32 = 0
                 Dim pos1 As Int32 = 0
 
                 ' Decodes one record per pass. After a match, the next search starts from that
                 ' record's $END. The pass ends when no further $BEGIN is found in the chunk.
                 Do Until pos = -1
-                    pos = FindText(valus, buff, "$BEGIN")
+                    pos = FindText(startAt, buff, "$BEGIN")
                     If Not pos = 0 And Not pos = -1 Then
                         pos1 = FindText(pos, buff, "$END")
                         Dim gCount As Long = readEndPosition + pos
@@ -1509,7 +1509,7 @@ Public Class GPSMoviePlayer
                             targetStr = ""
 
                             Dim isTagBuilt As Boolean = MovieFileTagDecoder.BuildGPSInfFromStr(gTagStr, FileGPSTagTable(filePath))
-                            valus = pos1
+                            startAt = pos1
                         Else
                             ' A $BEGIN without a $END in this chunk moves the next chunk's start
                             ' to one byte before that $BEGIN, since FindText finds no match at
@@ -1649,11 +1649,11 @@ Public Class GPSMoviePlayer
 
         ' G-sensor tags are keyed in 200 ms steps. For example, CurPos 10000 ms with a base of
         ' 2000 ms gives 50 + 10 = 60.
-        Dim readFromTagtimeMilSecond As Long = CLng(CurPos / 200 + (FileGPSTagTable(ShowingGSensorGraphFile).BaseStartTimeMilSecond / 200))
+        Dim readFromTagSlot As Long = CLng(CurPos / 200 + (FileGPSTagTable(ShowingGSensorGraphFile).BaseStartTimeMilSecond / 200))
 
         If FileGPSTagTable.ContainsKey(ShowingGSensorGraphFile) Then
-            If FileGPSTagTable(playingfile).GSensorTagList.ContainsKey(readFromTagtimeMilSecond) Then
-                ShowingGSensorTagList.Add(FileGPSTagTable(playingfile).GSensorTagList(readFromTagtimeMilSecond))
+            If FileGPSTagTable(playingfile).GSensorTagList.ContainsKey(readFromTagSlot) Then
+                ShowingGSensorTagList.Add(FileGPSTagTable(playingfile).GSensorTagList(readFromTagSlot))
                 Dim i As Integer = 0
 
                 ' Portion to crop
@@ -1662,8 +1662,8 @@ Public Class GPSMoviePlayer
                 Dim dstGraphic As Graphics = Graphics.FromImage(newimage)
                 dstGraphic.Clear(Color.Black)
 
-                Dim penBlack As New Pen(Color.Gray)
-                Dim penWhile As New Pen(Color.Gray)
+                Dim penZeroLine As New Pen(Color.Gray)
+                Dim penQuarterLine As New Pen(Color.Gray)
                 Dim penRed As New Pen(Color.Red)
                 Dim penYellow As New Pen(Brushes.Yellow)
                 Dim penBlue As New Pen(Brushes.DodgerBlue)
@@ -1673,27 +1673,27 @@ Public Class GPSMoviePlayer
                 Dim curPoint1 As New Point
                 curPoint1.X = GSensorGPWidth
                 curPoint1.Y = GSensorGPHeight / 4
-                dstGraphic.DrawLine(penWhile, curPoint, curPoint1)
+                dstGraphic.DrawLine(penQuarterLine, curPoint, curPoint1)
                 curPoint = New Point
                 curPoint.X = 0
                 curPoint.Y = GSensorGPHeight / 2
                 curPoint1 = New Point
                 curPoint1.X = GSensorGPWidth
                 curPoint1.Y = GSensorGPHeight / 2
-                dstGraphic.DrawLine(penBlack, curPoint, curPoint1)
+                dstGraphic.DrawLine(penZeroLine, curPoint, curPoint1)
                 curPoint = New Point
                 curPoint.X = 0
                 curPoint.Y = GSensorGPHeight * 3 / 4
                 curPoint1 = New Point
                 curPoint1.X = GSensorGPWidth
                 curPoint1.Y = GSensorGPHeight * 3 / 4
-                dstGraphic.DrawLine(penWhile, curPoint, curPoint1)
+                dstGraphic.DrawLine(penQuarterLine, curPoint, curPoint1)
 
                 Dim NewGSensorTagList As List(Of GSensorTag) = New List(Of GSensorTag)
                 NewGSensorTagList.Clear()
                 For i = 0 To ShowingGSensorTagList.Count - 1
                     ' Keeps only tags within 100 steps of 200 ms (20 seconds) of the current key.
-                    If ShowingGSensorTagList(i).DurationTime / 200 >= readFromTagtimeMilSecond - 100 Then
+                    If ShowingGSensorTagList(i).DurationTime / 200 >= readFromTagSlot - 100 Then
                         NewGSensorTagList.Add(ShowingGSensorTagList(i))
                     End If
                 Next
@@ -1714,39 +1714,39 @@ Public Class GPSMoviePlayer
                 Dim lastPointZ As New Point
                 For i = beginN To pointsCount - 1
                     curGSensor = ShowingGSensorTagList(i)
-                    Dim firePGX As New Point
-                    firePGX.X = (i - beginN) * GSensorGPUnitWidth
+                    Dim pointX As New Point
+                    pointX.X = (i - beginN) * GSensorGPUnitWidth
                     ' Y grows downward, so positive g is drawn above the zero line. With a height
                     ' of 143, one g is 35.75 px, and +1 g lands at 71.5 - 35.75 = 35.75.
-                    firePGX.Y = (-(curGSensor.AccX * GSensorGPUnitHeight) + GSensorGPZeroY)
-                    Dim firePGY As New Point
-                    firePGY.X = (i - beginN) * GSensorGPUnitWidth
-                    firePGY.Y = (-(curGSensor.AccY * GSensorGPUnitHeight) + GSensorGPZeroY)
-                    Dim firePGZ As New Point
-                    firePGZ.X = (i - beginN) * GSensorGPUnitWidth
-                    firePGZ.Y = (-(curGSensor.AccZ * GSensorGPUnitHeight) + GSensorGPZeroY)
+                    pointX.Y = (-(curGSensor.AccX * GSensorGPUnitHeight) + GSensorGPZeroY)
+                    Dim pointY As New Point
+                    pointY.X = (i - beginN) * GSensorGPUnitWidth
+                    pointY.Y = (-(curGSensor.AccY * GSensorGPUnitHeight) + GSensorGPZeroY)
+                    Dim pointZ As New Point
+                    pointZ.X = (i - beginN) * GSensorGPUnitWidth
+                    pointZ.Y = (-(curGSensor.AccZ * GSensorGPUnitHeight) + GSensorGPZeroY)
 
                     If i = beginN Then
-                        lastPointX = firePGX
+                        lastPointX = pointX
                     Else
-                        Dim nextPointX As Point = firePGX
+                        Dim nextPointX As Point = pointX
                         dstGraphic.DrawLine(penRed, lastPointX, nextPointX)
-                        lastPointX = firePGX
+                        lastPointX = pointX
                     End If
 
                     If i = beginN Then
-                        lastPointY = firePGY
+                        lastPointY = pointY
                     Else
-                        Dim nextPointY As Point = firePGY
+                        Dim nextPointY As Point = pointY
                         dstGraphic.DrawLine(penYellow, lastPointY, nextPointY)
-                        lastPointY = firePGY
+                        lastPointY = pointY
                     End If
                     If i = beginN Then
-                        lastPointZ = firePGZ
+                        lastPointZ = pointZ
                     Else
-                        Dim nextPointZ As Point = firePGZ
+                        Dim nextPointZ As Point = pointZ
                         dstGraphic.DrawLine(penBlue, lastPointZ, nextPointZ)
-                        lastPointZ = firePGZ
+                        lastPointZ = pointZ
                     End If
 
                 Next
@@ -1760,7 +1760,7 @@ Public Class GPSMoviePlayer
                 ' The graph is drawn through the Graphics cached from CreateGraphics, so it is not
                 ' kept when the control repaints. It reappears only on the next worker run.
                 gp.DrawImage(newimage, v1, v1, GraphicsUnit.Pixel)
-                For Each pen As Pen In {penBlack, penWhile, penRed, penYellow, penBlue}
+                For Each pen As Pen In {penZeroLine, penQuarterLine, penRed, penYellow, penBlue}
                     pen.Dispose()
                 Next
                 dstGraphic.Dispose()
