@@ -7,7 +7,7 @@ Imports System.Windows.Forms
 Public Class PicScrollBar
 
     Private isMouseDown As Boolean = False
-    Private FormLocation As Point
+    Private BtnLocation As Point
     Private mouseOffset As Point
     Private borderwidth As Integer = 3
     Private scrollwidth As Integer
@@ -193,9 +193,9 @@ Public Class PicScrollBar
             If isMouseDown = True Then
                 ' Screen coordinates are used for both the start and the current pointer position,
                 ' so moving the thumb does not shift the reference point.
-                Dim dtMouseOffset = Control.MousePosition()
-                dbx = mouseOffset.X - dtMouseOffset.X
-                Dim locationChanged As New Point(FormLocation.X - dbx, 0)
+                Dim curMousePosition = Control.MousePosition()
+                dbx = mouseOffset.X - curMousePosition.X
+                Dim locationChanged As New Point(BtnLocation.X - dbx, 0)
 
                 ' With the Load layout these limits are 0 and Width minus the thumb width.
                 If locationChanged.X < PicBoxBg.Location.X - borderwidth Then
@@ -232,7 +232,7 @@ Public Class PicScrollBar
             ' Only the left button starts a drag.
             If e.Button = Windows.Forms.MouseButtons.Left Then
                 isMouseDown = True
-                FormLocation = PicBoxScrollBtn.Location
+                BtnLocation = PicBoxScrollBtn.Location
                 mouseOffset = Control.MousePosition
                 PicBoxScrollBtn.Image = newBtnClickedImg
             End If
