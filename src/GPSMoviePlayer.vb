@@ -164,12 +164,9 @@ Public Class GPSMoviePlayer
     ''' </summary>
     Protected Overrides Sub WndProc(ByRef msg As System.Windows.Forms.Message)
         If msg.Msg = WM_HOTKEY Then
-            Dim i As IntPtr = msg.WParam
-            Dim str As String = i.ToString()
-            Select Case str
+            Select Case msg.WParam.ToString()
                 Case "100"
                     PlayerControl.fullScreen = False
-                    Exit Select
             End Select
         End If
         MyBase.WndProc(msg)
@@ -203,7 +200,7 @@ Public Class GPSMoviePlayer
             HideRateRelatedBtn()
         End If
         ' Id 100 must match WndProc and both UnregisterHotKey calls.
-        RegisterHotKey(Me.Handle, 100, MOD_NONE, 27)
+        RegisterHotKey(Me.Handle, 100, MOD_NONE, Keys.Escape)
         IniMovFileList()
         IniGSensorChart()
         LoadLastFileList()
@@ -421,7 +418,7 @@ Public Class GPSMoviePlayer
                     ' The bar runs from 0 to 100 percent and currentPosition is in seconds. For
                     ' example, 40% of 150 s gives 150000 * 0.4 / 1000 = 60. The flag is set before
                     ' the seek so that the next updatePosDemo draws the skipped route.
-                    Dim rate As Double = System.Convert.ToDouble(PlayScrollBar.CurrentPosition) / 100
+                    Dim rate As Double = PlayScrollBar.CurrentPosition / 100
                     Dim maxVal As Integer = System.Convert.ToInt32(PlayerControl.currentMedia.duration * 1000)
                     Dim targetPos As Integer = maxVal * rate / 1000
                     isPlayScrollClicked = True
@@ -662,17 +659,17 @@ Public Class GPSMoviePlayer
             Dim fName() As String = OpenFile.FileNames
             If fName.Length > 0 Then
                 For i As Integer = 0 To fName.Length - 1
-                    If Not movfileList.Contains(fName(i).ToString()) Then
-                        movfileList.Add(fName(i).ToString())
+                    If Not movfileList.Contains(fName(i)) Then
+                        movfileList.Add(fName(i))
                     End If
-                    If Not FileGPSTagTable.ContainsKey(fName(i).ToString()) Then
+                    If Not FileGPSTagTable.ContainsKey(fName(i)) Then
                         Dim fi As New FileInfo(fName(i))
                         Dim tagInfo As New MovieFileTagInfo
-                        tagInfo.FileFullPathName = fName(i).ToString()
-                        tagInfo.FileName = fi.Name.ToString()
-                        tagInfo.RecordedDate = GetMovieStartDateByName(fi.Name.ToString(), fi)
-                        tagInfo.RecordedLength = GetMp4Duration(fName(i).ToString())
-                        FileGPSTagTable.Add(fName(i).ToString(), tagInfo)
+                        tagInfo.FileFullPathName = fName(i)
+                        tagInfo.FileName = fi.Name
+                        tagInfo.RecordedDate = GetMovieStartDateByName(fi.Name, fi)
+                        tagInfo.RecordedLength = GetMp4Duration(fName(i))
+                        FileGPSTagTable.Add(fName(i), tagInfo)
                     End If
 
                 Next
@@ -775,15 +772,15 @@ Public Class GPSMoviePlayer
             If movfileList.Count > 0 Then
 
                 For i As Integer = 0 To movfileList.Count - 1
-                    If System.IO.File.Exists(movfileList(i).ToString()) Then
-                        If Not FileGPSTagTable.ContainsKey(movfileList(i).ToString()) Then
+                    If System.IO.File.Exists(movfileList(i)) Then
+                        If Not FileGPSTagTable.ContainsKey(movfileList(i)) Then
                             Dim fi As New FileInfo(movfileList(i))
                             Dim tagInfo As New MovieFileTagInfo
-                            tagInfo.FileFullPathName = movfileList(i).ToString()
-                            tagInfo.FileName = fi.Name.ToString()
-                            tagInfo.RecordedDate = GetMovieStartDateByName(fi.Name.ToString(), fi)
-                            tagInfo.RecordedLength = GetMp4Duration(movfileList(i).ToString())
-                            FileGPSTagTable.Add(movfileList(i).ToString(), tagInfo)
+                            tagInfo.FileFullPathName = movfileList(i)
+                            tagInfo.FileName = fi.Name
+                            tagInfo.RecordedDate = GetMovieStartDateByName(fi.Name, fi)
+                            tagInfo.RecordedLength = GetMp4Duration(movfileList(i))
+                            FileGPSTagTable.Add(movfileList(i), tagInfo)
                         End If
                     Else
                         movfileList.RemoveAt(i)
@@ -831,14 +828,14 @@ Public Class GPSMoviePlayer
                 Dim newIt As New Windows.Forms.ListViewItem("", i)
                 newIt.Checked = False
                 Try
-                    If FileGPSTagTable.ContainsKey(movfileList(i).ToString()) Then
-                        newIt.SubItems.Add(movfileList(i).ToString())
-                        newIt.SubItems.Add(FileGPSTagTable(movfileList(i).ToString()).FileName)
-                        Dim recordedate As String = FileGPSTagTable(movfileList(i).ToString()).RecordedDate.ToString("yyyy-MM-dd")
-                        Dim time As String = FormatSecondtoTimeStr(FileGPSTagTable(movfileList(i).ToString()).RecordedLength)
+                    If FileGPSTagTable.ContainsKey(movfileList(i)) Then
+                        newIt.SubItems.Add(movfileList(i))
+                        newIt.SubItems.Add(FileGPSTagTable(movfileList(i)).FileName)
+                        Dim recordedate As String = FileGPSTagTable(movfileList(i)).RecordedDate.ToString("yyyy-MM-dd")
+                        Dim time As String = FormatSecondtoTimeStr(FileGPSTagTable(movfileList(i)).RecordedLength)
                         newIt.SubItems.Add(time)
                         If Not MovieTimeTable.ContainsKey(recordedate) Then
-                            MovieTimeTable.Add(recordedate, New TimeSpan(FileGPSTagTable(movfileList(i).ToString()).RecordedDate, FileGPSTagTable(movfileList(i).ToString()).RecordedLength))
+                            MovieTimeTable.Add(recordedate, New TimeSpan(FileGPSTagTable(movfileList(i)).RecordedDate, FileGPSTagTable(movfileList(i)).RecordedLength))
                         End If
 
                         fileListLV.Items.Add(newIt)
@@ -859,10 +856,9 @@ Public Class GPSMoviePlayer
     ''' For example, 3725 seconds becomes 1 h, 2 min and 5 s, formatted as "01:02:05".
     ''' </summary>
     Private Function FormatSecondtoTimeStr(second As Long) As String
-        Dim ss As String = second.ToString()
-        Dim hour As Integer = Fix(ss / 3600)
-        Dim minute As Integer = Fix((ss - hour * 3600) / 60)
-        Dim seconds As Integer = Fix(ss - hour * 3600 - minute * 60)
+        Dim hour As Integer = Fix(second / 3600)
+        Dim minute As Integer = Fix((second - hour * 3600) / 60)
+        Dim seconds As Integer = Fix(second - hour * 3600 - minute * 60)
         Return hour.ToString("00") & ":" & minute.ToString("00") & ":" & seconds.ToString("00")
 
     End Function
@@ -876,9 +872,9 @@ Public Class GPSMoviePlayer
         For i As Integer = 0 To fileListLV.Items.Count - 1
 
             If fileListLV.Items(i).Checked Then
-                movfileList.Remove(fileListLV.Items(i).SubItems(1).Text.ToString())
+                movfileList.Remove(fileListLV.Items(i).SubItems(1).Text)
             Else
-                PlayerControl.currentPlaylist.appendItem(PlayerControl.newMedia(fileListLV.Items(i).SubItems(1).Text.ToString()))
+                PlayerControl.currentPlaylist.appendItem(PlayerControl.newMedia(fileListLV.Items(i).SubItems(1).Text))
             End If
 
         Next
@@ -886,7 +882,7 @@ Public Class GPSMoviePlayer
     End Sub
     Private Sub fileListLV_DoubleClick(sender As Object, e As EventArgs) Handles fileListLV.DoubleClick
         Dim nIt As ListViewItem = fileListLV.SelectedItems(0)
-        PlayerControl.URL = nIt.SubItems(1).Text.ToString()
+        PlayerControl.URL = nIt.SubItems(1).Text
         DurationTimer.Enabled = True
         MapRefreshTimer.Enabled = True
         ' The old route is cleared before the new file starts, so the two tracks are not joined.
@@ -910,14 +906,13 @@ Public Class GPSMoviePlayer
         binaryReader.BaseStream.Position = 0
         Try
             Dim buff As Byte() = binaryReader.ReadBytes(1000)
-            Dim startAt As Int32 = 1
             Dim mvhdatombegin As Int32 = 0
             Dim AtomVersion As Int64 = 0
             Dim CreationTime As Int64 = 0
             Dim Timescale As Int64 = 0
             Dim Duration As Int64 = 0
 
-            mvhdatombegin = FindText(startAt, buff, "mvhd")
+            mvhdatombegin = FindText(1, buff, "mvhd")
             If Not mvhdatombegin = 0 And Not mvhdatombegin = -1 Then
                 'start read mvhd atom
                 'Version
@@ -1143,7 +1138,7 @@ Public Class GPSMoviePlayer
         If Double.TryParse(Latitude, style, culture, curDouble) And Double.TryParse(Longitude, style, culture, curDouble) Then
             If ctrl_ggmapBrowser.ReadyState = WebBrowserReadyState.Complete Then
                 Try
-                    ctrl_ggmapBrowser.Document.Body.All("hid_PathColorType").SetAttribute("value", MovieFileType.ToString())
+                    ctrl_ggmapBrowser.Document.Body.All("hid_PathColorType").SetAttribute("value", MovieFileType)
                     ctrl_ggmapBrowser.Document.Body.All("hid_posLatitude").SetAttribute("value", Latitude.ToString(culture))
                     ctrl_ggmapBrowser.Document.Body.All("hid_posLongitude").SetAttribute("value", Longitude.ToString(culture))
                     ctrl_ggmapBrowser.Document.Body.All("btn_rollbackTrack").RaiseEvent("onclick")
@@ -1368,7 +1363,7 @@ Public Class GPSMoviePlayer
             rotatedG.DrawImage(clockBg, New System.Drawing.Rectangle(0, 0, PictureBoxDirectionClock.Width, PictureBoxDirectionClock.Height), New System.Drawing.Rectangle(0, 0, PictureBoxDirectionClock.Width, PictureBoxDirectionClock.Height), GraphicsUnit.Pixel)
             ' 81 is the centre of the 162-wide dial, so the arrow is centred on it.
             rotatedG.DrawImage(rotaeImg, New System.Drawing.Rectangle(81 - CInt(newImgWidth) / 2, 81 - CInt(newImgWidth) / 2, newImgWidth, newImgWidth), New System.Drawing.Rectangle(0, 0, newImgWidth, newImgWidth), GraphicsUnit.Pixel)
-            PictureBoxDirectionClock.Image = CType(rotatednewimage, System.Drawing.Image)
+            PictureBoxDirectionClock.Image = rotatednewimage
             PictureBoxDirectionClock.BackColor = System.Drawing.Color.Transparent
         End If
     End Sub
@@ -1417,10 +1412,10 @@ Public Class GPSMoviePlayer
 
         If movfileList.Count > 0 Then
             For i As Integer = 0 To movfileList.Count - 1
-                If FileGPSTagTable.ContainsKey(movfileList(i).ToString()) Then
-                    If FileGPSTagTable(movfileList(i).ToString()).IsFileTagReadCompleted = False Then
+                If FileGPSTagTable.ContainsKey(movfileList(i)) Then
+                    If FileGPSTagTable(movfileList(i)).IsFileTagReadCompleted = False Then
                         If Not GPSInfoReadWorker.IsBusy Then
-                            GPSInfoReadWorker.RunWorkerAsync(movfileList(i).ToString())
+                            GPSInfoReadWorker.RunWorkerAsync(movfileList(i))
                         End If
                     End If
                 End If
@@ -1508,7 +1503,7 @@ Public Class GPSMoviePlayer
 
                             targetStr = ""
 
-                            Dim isTagBuilt As Boolean = MovieFileTagDecoder.BuildGPSInfFromStr(gTagStr, FileGPSTagTable(filePath))
+                            MovieFileTagDecoder.BuildGPSInfFromStr(gTagStr, FileGPSTagTable(filePath))
                             startAt = pos1
                         Else
                             ' A $BEGIN without a $END in this chunk moves the next chunk's start
@@ -1543,7 +1538,7 @@ Public Class GPSMoviePlayer
     ''' at index 0 also gives -1, because only a result above 0 counts as found. So callers never
     ''' receive 0, and their "Not pos = 0" tests never fire.
     ''' </summary>
-    Private Function FindText(start_at As Int32, ByRef ContentStr As Byte(), targetStr As String) As Object
+    Private Function FindText(start_at As Int32, ByRef ContentStr As Byte(), targetStr As String) As Int32
         'Declare variables, we'll look for a match here
         Dim ContentLen As Long = ContentStr.Length, MatchLen As Long = targetStr.Length
         Dim i As Long, c As Long, b As Long
@@ -1639,7 +1634,7 @@ Public Class GPSMoviePlayer
         Label_GZText.Text = LatesGSensorTag.AccZ.ToString(".00")
     End Sub
     Private Sub GSensorGraphWorker_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles GSensorGraphWorker.DoWork
-        Dim CurPos As Integer = CInt(e.Argument.ToString())
+        Dim CurPos As Integer = CInt(e.Argument)
 
         ' Changing files drops the accumulated samples, so the graph never mixes two recordings.
         If ShowingGSensorGraphFile <> playingfile Then
@@ -1729,23 +1724,20 @@ Public Class GPSMoviePlayer
                     If i = beginN Then
                         lastPointX = pointX
                     Else
-                        Dim nextPointX As Point = pointX
-                        dstGraphic.DrawLine(penRed, lastPointX, nextPointX)
+                        dstGraphic.DrawLine(penRed, lastPointX, pointX)
                         lastPointX = pointX
                     End If
 
                     If i = beginN Then
                         lastPointY = pointY
                     Else
-                        Dim nextPointY As Point = pointY
-                        dstGraphic.DrawLine(penYellow, lastPointY, nextPointY)
+                        dstGraphic.DrawLine(penYellow, lastPointY, pointY)
                         lastPointY = pointY
                     End If
                     If i = beginN Then
                         lastPointZ = pointZ
                     Else
-                        Dim nextPointZ As Point = pointZ
-                        dstGraphic.DrawLine(penBlue, lastPointZ, nextPointZ)
+                        dstGraphic.DrawLine(penBlue, lastPointZ, pointZ)
                         lastPointZ = pointZ
                     End If
 

@@ -48,7 +48,7 @@ Public Class MovieFileTagDecoder
 
             ' A GPGGA record passes this check, but only RMC fields are decoded below, so it is not
             ' stored as a fix; its sensor item is still read.
-            If (sItemsGPS(0).ToString() = "$BEGIN$GPRMC" Or sItemsGPS(0).ToString() = "$BEGIN$GPGGA") Then
+            If (sItemsGPS(0) = "$BEGIN$GPRMC" Or sItemsGPS(0) = "$BEGIN$GPGGA") Then
 
                 Dim bIsValied As Boolean = True
                 ' GPS slots are 100 ms wide: 10049 ms gives 100. Math.Round rounds halves to even,
@@ -62,7 +62,7 @@ Public Class MovieFileTagDecoder
                 End If
 
 
-                If (sItemsGPS(0).ToString() = "$BEGIN$GPRMC") Then
+                If (sItemsGPS(0) = "$BEGIN$GPRMC") Then
 
                     ' Status "V" marks the fix void. It is not stored, but the sensor item is
                     ' still read.
@@ -141,7 +141,7 @@ Public Class MovieFileTagDecoder
                 End If
                 ' The sensor item must contain "SENSOR" and at least four ':' parts, in the form
                 ' "name:x:y:z".
-                If (sItems.Length > 2 AndAlso String.IsNullOrEmpty(sItems(2)) = False AndAlso InStr(sItems(2).ToString, "SENSOR") > 0) Then
+                If (sItems.Length > 2 AndAlso String.IsNullOrEmpty(sItems(2)) = False AndAlso InStr(sItems(2), "SENSOR") > 0) Then
                     Dim sItemsSense As String()
                     sItemsSense = sItems(2).Split(New Char() {":"})
                     If sItemsSense.Length > 3 Then
@@ -180,7 +180,7 @@ Public Class MovieFileTagDecoder
                     ' them.
                     If Not thisFileTagInfo.GPSTagList.ContainsKey(dur) Then thisFileTagInfo.GPSTagList.Add(dur, tmpGPSTag)
                 End If
-            ElseIf InStr(sItemsGPS(0).ToString, "$BEGINGSENSOR") > 0 Then
+            ElseIf InStr(sItemsGPS(0), "$BEGINGSENSOR") > 0 Then
                 Dim sItemsSense As String()
                 sItemsSense = sItemsGPS(0).Split(New Char() {":"})
                 If Double.TryParse(sItemsSense(1), NumStyle, NumCulture, tmp) Then
