@@ -1,5 +1,5 @@
 ''' <summary>
-''' The rules that the jobs rest on: the list's duration text and recorded dates, the ends of the
+''' The rules the player rests on: the list's duration text and recorded dates, the ends of the
 ''' list, the position bar and the rounded panels.
 ''' </summary>
 Public Class RuleTests

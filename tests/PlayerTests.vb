@@ -1,6 +1,6 @@
 Imports System.Reflection
 
-Public Class PlayerJobsTests
+Public Class PlayerTests
 
     Private Shared ReadOnly Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
 
